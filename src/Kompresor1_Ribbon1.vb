@@ -189,7 +189,7 @@ Konc:
         vse_skupaj = aRange.Text
 
         vse_skupaj_x = Len(vse_skupaj)
-        st_dolo = 0
+        st_dolo = vse_skupaj_x
         ax1 = Len(vse_skupaj)
         ' The text is walked from the end, so each replacement shifts only characters after the
         ' positions still to come, and a and ax1 stay valid against the unchanged snapshot in
@@ -211,7 +211,7 @@ Konc:
                         ' Word ranges count from 0 and Mid from 1, so Start = a is the character
                         ' after the mark at a, and End = ax1 ends just after Mid's last character.
                         Zamenjaj_stavek(temp1, a, ax1)
-                        st_dolo = st_dolo + Len(temp1)
+                        st_dolo = st_dolo + Len(temp1) - Len(temp2)
                         ' Progress counts from the end, e.g. a = 250 of 1000 shows 75 %, and it
                         ' refreshes only when a sentence changed.
                         form.Label1.Text = 100 - Int((a / vse_skupaj_x) * 100) & " %"
