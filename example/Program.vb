@@ -3,11 +3,17 @@
 Public Module Program
 
     Sub Main(ByVal args() As String)
-        Dim word As New Application With {.ActiveDocument = New Document}
-        word.ActiveDocument.Range.Text = IO.File.ReadAllText(args(0))
+        Dim word = Odpri(IO.File.ReadAllText(args(0)))
         TekstKompresor(word).PerformClick()
         IO.File.WriteAllText(args(0), word.ActiveDocument.Range.Text)
     End Sub
+
+    ' Opens the text as Word's active document.
+    Public Function Odpri(ByVal tekst As String) As Application
+        Dim word As New Application With {.ActiveDocument = New Document}
+        word.ActiveDocument.Range.Text = tekst
+        Return word
+    End Function
 
     ' Starts the add-in as Word does, shows its ribbons and finds the button on the tab "Kompresor".
     Public Function TekstKompresor(ByVal word As Application) As RibbonButton

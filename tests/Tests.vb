@@ -2,20 +2,14 @@ Public Class Tests
 
     Private Const Stavki As String = "Pes, ki laja, teče. Mačka, ki je stara, spi. Ptič, ki poje. Riba plava (kot vedno) v vodi."
 
-    Private Shared Function Odpri(ByVal tekst As String) As Microsoft.Office.Interop.Word.Application
-        Dim application As New Microsoft.Office.Interop.Word.Application With {.ActiveDocument = New Microsoft.Office.Interop.Word.Document}
-        application.ActiveDocument.Range.Text = tekst
-        Return application
-    End Function
-
     Private Shared Function Ribbon() As Kompresor1.Kompresor1_Ribbon1
-        Return New Kompresor1.ThisAddIn(Odpri("")).CreateRibbonObjects()(0)
+        Return New Kompresor1.ThisAddIn(Example.Program.Odpri("")).CreateRibbonObjects()(0)
     End Function
 
     ' Presses "Tekst kompresor" while a timer plays the user: it presses Form1's Button1 when
     ' prekini is set, and closes the message box.
     Private Shared Function Skrajsaj(ByVal tekst As String, ByVal prekini As Boolean) As String
-        Dim word = Odpri(tekst)
+        Dim word = Example.Program.Odpri(tekst)
         Dim button = Example.Program.TekstKompresor(word)
         Using timer As New Timer With {.Interval = 1}
             AddHandler timer.Tick, Sub()
@@ -35,7 +29,7 @@ Public Class Tests
 
     <Fact>
     Public Sub Start_ribbon_holds_Tekst_kompresor_with_its_image()
-        Assert.NotNull(Example.Program.TekstKompresor(Odpri("")).Image)
+        Assert.NotNull(Example.Program.TekstKompresor(Example.Program.Odpri("")).Image)
     End Sub
 
     <Fact>
