@@ -121,6 +121,7 @@ Public Class Kompresor1_Ribbon1
         Dim request As HttpWebRequest = DirectCast(WebRequest.Create("http://www.stats.example/projekti/kompresor/v2/podatki/preberi_podatke.asp?dolo=" & dolo & "&dolk=" & dolk), HttpWebRequest)
         request.Method = "GET"
         Dim response As HttpWebResponse = DirectCast(request.GetResponse, HttpWebResponse)
+        response.Close()
         On Error GoTo 0
     End Sub
     Public Function F_odrezi_vrinjen_stavek_s_ki(ByVal stavek As String)
@@ -130,10 +131,10 @@ Public Class Kompresor1_Ribbon1
         For i = Len(stavek) To 1 Step -1
             If InStr(select_simbol_za_konec, Mid(stavek, i, 1)) = 0 Then Exit For
         Next i
-        ki = InStr(stavek, ", ki")
+        ki = InStr(stavek, ", ki ")
         k = InStr(ki + 1, stavek, ", ")
         If ki > 0 And k = 0 Then
-            ' Cuts from ", ki" up to the trailing run of end marks, only when no ", " follows it,
+            ' Cuts from ", ki " up to the trailing run of end marks, only when no ", " follows it,
             ' e.g. "Pes, ki laja." becomes "Pes.".
             stavek = Mid(stavek, 1, ki - 1) + Mid(stavek, i + 1, Len(stavek) - i)
         End If
@@ -163,7 +164,7 @@ Delc:
 Konc:
         F_odstrani_nekaj_med_nekaj = stavek
     End Function
-    Public Sub Zamenjaj_stavek(ByVal stavek As String, ByVal ax1 As Integer, ByVal ax2 As Integer)
+    Public Function Zamenjaj_stavek(ByVal stavek As String, ByVal ax1 As Integer, ByVal ax2 As Integer) As Boolean
         Dim aRange As Microsoft.Office.Interop.Word.Range
         Dim aDocument As Microsoft.Office.Interop.Word.Document
         aDocument = Globals.ThisAddIn.Application.ActiveDocument
@@ -172,8 +173,9 @@ Konc:
         aRange.Start = ax1
         aRange.End = ax2
         aRange.Text = stavek
+        Zamenjaj_stavek = (Err.Number = 0)
         On Error GoTo 0
-    End Sub
+    End Function
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles Button2.Click
         ' krajsaj
         Dim a, ax1, vse_skupaj, vse_skupaj_x, st_dolo, temp1, temp2 As Object
@@ -194,12 +196,15 @@ Konc:
         ' The text is walked from the end, so each replacement shifts only characters after the
         ' positions still to come, and a and ax1 stay valid against the unchanged snapshot in
         ' vse_skupaj.
-        For a = Len(vse_skupaj) - 1 To 1 Step -1
+        For a = Len(vse_skupaj) - 1 To 0 Step -1
 
 
             ' The loop stops as soon as the form's Button1 is hidden.
             If form.Button1.Visible = False Then Exit For
-            If InStr(select_simbol_za_konec, Mid(vse_skupaj, a, 1)) > 0 Then
+            If a = 0 OrElse InStr(select_simbol_za_konec, Mid(vse_skupaj, a, 1)) > 0 Then
+                ' Pending window messages go through at each sentence end, so the form shows its
+                ' progress and a click on its Button1 hides that button.
+                Application.DoEvents()
                 temp1 = Mid(vse_skupaj, a + 1, ax1 - a)
                 If InStr(temp1, " ") > 0 And Len(temp1) > 3 Then
                     temp2 = temp1
@@ -209,9 +214,9 @@ Konc:
                     temp1 = F_odstrani_nekaj_med_nekaj(temp1, " (", ")")
                     If temp2 <> temp1 Then
                         ' Word ranges count from 0 and Mid from 1, so Start = a is the character
-                        ' after the mark at a, and End = ax1 ends just after Mid's last character.
-                        Zamenjaj_stavek(temp1, a, ax1)
-                        st_dolo = st_dolo + Len(temp1) - Len(temp2)
+                        ' after the mark at a (the first one when a = 0), and End = ax1 ends just
+                        ' after Mid's last character.
+                        If Zamenjaj_stavek(temp1, a, ax1) Then st_dolo = st_dolo + Len(temp1) - Len(temp2)
                         ' Progress counts from the end, e.g. a = 250 of 1000 shows 75 %, and it
                         ' refreshes only when a sentence changed.
                         form.Label1.Text = 100 - Int((a / vse_skupaj_x) * 100) & " %"
@@ -232,7 +237,7 @@ Konc:
         ax1 = Int(a / 60)
         a = a - (ax1 * 60)
         vse_skupaj = "Tekst skrajšan za " & vse_skupaj_x - st_dolo & " znakov (prihranek: " & ax1 & " ur in " & a & " min)"
-        form.Visible = False
+        form.Close()
 
         MsgBox(vse_skupaj)
     End Sub

@@ -34,7 +34,7 @@ Public Class Tests
 
     <Fact>
     Public Sub Tekst_kompresor_shortens_the_document_in_place()
-        Assert.Equal("Pes, ki laja, teče. Mačka spi. Ptič. Riba plava  v vodi.", Skrajsaj(Stavki, False))
+        Assert.Equal("Pes teče. Mačka spi. Ptič. Riba plava  v vodi.", Skrajsaj(Stavki, False))
     End Sub
 
     <Fact>
@@ -47,6 +47,7 @@ Public Class Tests
         Dim ribbon = Tests.Ribbon()
         Assert.Equal("Pes!?", ribbon.F_odrezi_vrinjen_stavek_s_ki("Pes, ki laja!?"))
         Assert.Equal("Pes, ki laja, teče.", ribbon.F_odrezi_vrinjen_stavek_s_ki("Pes, ki laja, teče."))
+        Assert.Equal("Kupil je jabolka, kivi.", ribbon.F_odrezi_vrinjen_stavek_s_ki("Kupil je jabolka, kivi."))
     End Sub
 
     <Fact>
@@ -67,7 +68,7 @@ Public Class Tests
                                                                      Return context.Result.Request.Url.PathAndQuery
                                                                  End Function)
             Skrajsaj(Stavki, False)
-            Assert.Equal("/projekti/kompresor/v2/podatki/preberi_podatke.asp?dolo=90&dolk=56", zahteva.Result)
+            Assert.Equal("/projekti/kompresor/v2/podatki/preberi_podatke.asp?dolo=90&dolk=46", zahteva.Result)
         End Using
     End Sub
 
