@@ -178,7 +178,7 @@ Konc:
     End Function
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles Button2.Click
         ' krajsaj
-        Dim a, ax1, vse_skupaj, vse_skupaj_x, st_dolo, temp1, temp2 As Object
+        Dim a, ax1, vse_skupaj, vse_skupaj_x, st_dolk, temp1, temp2 As Object
         Dim form As Form1 = New Form1
         form.Label1.Text = "0 %"
         form.Button1.Visible = True
@@ -191,7 +191,7 @@ Konc:
         vse_skupaj = aRange.Text
 
         vse_skupaj_x = Len(vse_skupaj)
-        st_dolo = vse_skupaj_x
+        st_dolk = vse_skupaj_x
         ax1 = Len(vse_skupaj)
         ' The text is walked from the end, so each replacement shifts only characters after the
         ' positions still to come, and a and ax1 stay valid against the unchanged snapshot in
@@ -216,7 +216,7 @@ Konc:
                         ' Word ranges count from 0 and Mid from 1, so Start = a is the character
                         ' after the mark at a (the first one when a = 0), and End = ax1 ends just
                         ' after Mid's last character.
-                        If Zamenjaj_stavek(temp1, a, ax1) Then st_dolo = st_dolo + Len(temp1) - Len(temp2)
+                        If Zamenjaj_stavek(temp1, a, ax1) Then st_dolk = st_dolk + Len(temp1) - Len(temp2)
                         ' Progress counts from the end, e.g. a = 250 of 1000 shows 75 %, and it
                         ' refreshes only when a sentence changed.
                         form.Label1.Text = 100 - Int((a / vse_skupaj_x) * 100) & " %"
@@ -229,14 +229,14 @@ Konc:
 
         Next a
 
-        Call Poslji_podatke_na_splet(vse_skupaj_x, st_dolo)
+        Call Poslji_podatke_na_splet(vse_skupaj_x, st_dolk)
 
 
         ' The division by 1180 gives whole minutes, e.g. 100300 gives 85, shown as 1 ur in 25 min.
-        a = Int((vse_skupaj_x - st_dolo) / 1180)
+        a = Int((vse_skupaj_x - st_dolk) / 1180)
         ax1 = Int(a / 60)
         a = a - (ax1 * 60)
-        vse_skupaj = "Tekst skrajšan za " & vse_skupaj_x - st_dolo & " znakov (prihranek: " & ax1 & " ur in " & a & " min)"
+        vse_skupaj = "Tekst skrajšan za " & vse_skupaj_x - st_dolk & " znakov (prihranek: " & ax1 & " ur in " & a & " min)"
         form.Close()
 
         MsgBox(vse_skupaj)
